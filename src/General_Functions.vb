@@ -18,6 +18,8 @@ Partial Module General_Functions
 #Region "Declares"
     Public Declare Function GetDeviceCaps Lib "gdi32" _
                             (ByVal hDC As Integer, ByVal nIndex As Integer) As Integer
+    ' GetDeviceCaps index of the horizontal pixels per logical inch
+    Private Const LOGPIXELSX As Integer = 88
 #End Region
 
 #Region "Symbol Style Functions"
@@ -77,6 +79,24 @@ Partial Module General_Functions
         gr.ReleaseHdc(hdc)
         gr.Dispose()
         Return bm
+    End Function
+
+    ''' <summary>
+    ''' A display transformation for a bitmap of lWidth by lHeight pixels: pixel units are both its
+    ''' world and its device, at the resolution of the device context.
+    ''' </summary>
+    Public Function CreateTransFromDC(ByVal hDC As Integer, ByVal lWidth As Integer, ByVal lHeight As Integer) As IDisplayTransformation
+        Dim pBounds As IEnvelope = New EnvelopeClass()
+        pBounds.PutCoords(0, 0, lWidth, lHeight)
+        Dim deviceRect As tagRECT
+        deviceRect.right = lWidth
+        deviceRect.bottom = lHeight
+
+        Dim pDisplayTransformation As IDisplayTransformation = New DisplayTransformation()
+        pDisplayTransformation.VisibleBounds = pBounds
+        pDisplayTransformation.DeviceFrame = deviceRect
+        pDisplayTransformation.Resolution = GetDeviceCaps(hDC, LOGPIXELSX)
+        Return pDisplayTransformation
     End Function
 
     Public Function CreateSymShape(ByVal pSymbol As ISymbol, _

@@ -71,6 +71,42 @@ Public Class GeoTextPropertyPage
 
     Private m_dirtyFlag As Boolean = False
 
+    Private m_pageTitle As String
+    Private m_pageSite As IComPropertyPageSite
+    Private m_TextElement As ITextElement 'TextElement being edited
+    Private m_GeoTextProperties As IPropertySet 'working copy of its geo-text properties
+    Private m_pDataFrames As Collection
+    Private m_pDataFrame As IMapFrame
+    Private m_pFeatureLayers As Collection
+    Private m_pFeatureLayer As IFeatureLayer
+    Private m_pExpressionBuilder As FENDEVEXExpressions.FENDEVEXExpressionEvaluator
+    ' -------------- Settings read by SetupForActivation ----------------------
+    Private m_sDataFrameName As String
+    Private m_sFeatureLayerName As String
+    Private m_sExpression As String
+    Private m_bWrapText As Boolean
+    Private m_iWrapLength As Short
+    Private m_sQueryPointType As String
+    Private m_dQueryPointX As Double
+    Private m_dQueryPointY As Double
+    Private m_iQueryPointFrame As Short
+    Private m_bOffsetQueryPoint As Boolean
+    Private m_dOffsetX As Double
+    Private m_dOffsetY As Double
+    Private m_bBufferQueryPoint As Boolean
+    Private m_dBufferDistance As Double
+    Private m_bVisibleOnly As Boolean
+    Private m_bExtractSingle As Boolean
+    Private m_bDelimeterNewLine As Boolean
+    Private m_sDelimeter As String
+    Private m_bSubstituteNoFeature As Boolean
+    Private m_sSubstituteText As String
+    '-----------------------------------------------------
+    Private m_bValidDataFrame As Boolean
+    Private m_bValidLayer As Boolean
+    Private m_bValidExpression As Boolean
+    Private m_bCanDrawText As Boolean
+
     ''' <summary>
     ''' The site is told only when the flag actually flips, so repeated calls with the same value
     ''' cost nothing.
@@ -426,7 +462,7 @@ Public Class GeoTextPropertyPage
         Dim m_pApp As Object
         ' AppRef returns the application this code is running in, giving access to its document
         ' and page layout.
-        m_pApp = Activator.CreateInstance(Type.GetTypeFromProgID("esriFramework.AppRef"))
+        m_pApp = CreateObject("esriFramework.AppRef")
         Dim pApp As IApplication = CType(m_pApp, IApplication)
         Dim pMxDoc As IMxDocument = CType(pApp.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument)
 
@@ -912,7 +948,7 @@ Public Class GeoTextPropertyPage
         m_pExpressionBuilder = New FENDEVEXExpressions.FENDEVEXExpressionEvaluator
 
         Dim m_pApp As Object
-        m_pApp = Activator.CreateInstance(Type.GetTypeFromProgID("esriFramework.AppRef"))
+        m_pApp = CreateObject("esriFramework.AppRef")
         Dim pApp As IApplication = CType(m_pApp, IApplication)
 
         m_pFieldNames = New Collection

@@ -104,8 +104,7 @@ Public Class SybeRaManager
 
             ' AppRef refers to the running ArcMap application and can only be created inside that
             ' process.
-            t = Type.GetTypeFromProgID("esriFramework.AppRef")
-            oApp = Activator.CreateInstance(t)
+            oApp = CreateObject("esriFramework.AppRef")
             pApp = CType(oApp, IApplication)
             pDoc = pApp.Document
 
@@ -121,9 +120,9 @@ Public Class SybeRaManager
                 pElement = CType(TextElement, IElement)
                 pElementProperties = CType(pElement, IElementProperties)
                 pCustomProperty = pElementProperties.CustomProperty
-                ' Settings live two property sets deep: CustomProperty, then "MapLogicProperties",
+                ' Settings live two property sets deep: CustomProperty, then "SelriNexProperties",
                 ' then "GeoTextProperties".
-                pPropertySet = pCustomProperty.GetProperty("MapLogicProperties")
+                pPropertySet = pCustomProperty.GetProperty("SelriNexProperties")
                 GeoTextProperties = pPropertySet.GetProperty("GeoTextProperties")
 
                 ' Retrieve element properties
@@ -265,7 +264,7 @@ Public Class SybeRaManager
         Dim pElement As IElement = CType(TextElement, IElement)
         Dim pElementProperties As IElementProperties = CType(pElement, IElementProperties)
         Dim pCustomProperty As IPropertySet = pElementProperties.CustomProperty
-        Dim pPropertySet As IPropertySet = pCustomProperty.GetProperty("MapLogicProperties")
+        Dim pPropertySet As IPropertySet = pCustomProperty.GetProperty("SelriNexProperties")
         Dim GeoTextProperties As IPropertySet = pPropertySet.GetProperty("GeoTextProperties")
 
         ' Retrieve element properties
@@ -308,8 +307,7 @@ Public Class SybeRaManager
         Dim pFeatureLayer2 As ESRI.ArcGIS.Carto.IFeatureLayer
 
         ' Get common application object and document hooks
-        t = Type.GetTypeFromProgID("esriFramework.AppRef")
-        oApp = Activator.CreateInstance(t)
+        oApp = CreateObject("esriFramework.AppRef")
         pApp = CType(oApp, IApplication)
         pDoc = pApp.Document
 
@@ -327,7 +325,7 @@ Public Class SybeRaManager
         End If
 
         ' If Feature layer Is Not set, then no text Or Empty string()
-        If m_sFeatureLayerName = "<None>" Then
+        If sFeatureLayerName = "<None>" Then
             bCanDrawText = False
             Exit Function
         End If
@@ -396,8 +394,7 @@ Public Class SybeRaManager
         Dim pDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument
         Dim pView As ESRI.ArcGIS.Carto.IActiveView
 
-        t = Type.GetTypeFromProgID("esriFramework.AppRef")
-        oApp = Activator.CreateInstance(t)
+        oApp = CreateObject("esriFramework.AppRef")
         pApp = CType(oApp, IApplication)
         pDoc = pApp.Document
 
@@ -515,8 +512,7 @@ Public Class SybeRaManager
         Dim oApp As Object
         Dim pApp As IApplication
 
-        t = Type.GetTypeFromProgID("esriFramework.AppRef")
-        oApp = Activator.CreateInstance(t)
+        oApp = CreateObject("esriFramework.AppRef")
         pApp = CType(oApp, IApplication)
         ' Get the path of the last template document
         sProjectFullName = pApp.Templates.Item(pApp.Templates.Count - 1)
