@@ -1062,6 +1062,8 @@ Public Class GeoTextPropertyPage
         If m_bInitializing Then Exit Sub
 
         Dim i As Integer
+        ' Kept before the layer list is reset, whose change handler sets the name to "<None>".
+        Dim sPreviousLayerName As String = m_sFeatureLayerName
 
         'reset the combo box
         Me.cmbFeatureLayer.Items.Clear()
@@ -1105,10 +1107,10 @@ Public Class GeoTextPropertyPage
 
             'find the datalayer name
             Dim p_bFoundFeatureLayer As Boolean = False
-            If (Not m_sFeatureLayerName = "<None>") Then
+            If (Not sPreviousLayerName = "<None>") Then
                 For i = 0 To Me.cmbFeatureLayer.Items.Count - 1
                     Dim m_sLayer As String = Me.cmbFeatureLayer.Items.Item(i).ToString
-                    If m_sLayer = m_sFeatureLayerName Then
+                    If m_sLayer = sPreviousLayerName Then
                         p_bFoundFeatureLayer = True
                         Me.cmbFeatureLayer.Text = m_sLayer
                     End If

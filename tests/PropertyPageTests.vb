@@ -34,11 +34,14 @@ Public Class PropertyPageTests
         Return result
     End Function
 
-    ''' <summary>The document, with a second frame "Overview" in a group element, and a group layer.</summary>
+    ''' <summary>
+    ''' The document, with a group layer "Transport" (the layers "Roads" and "Broken", which has no
+    ''' data) and, in a group element, a second frame "Overview" that has a "Parcels" layer of its own.
+    ''' </summary>
     Private Shared Function NewDocument(settings As Action(Of IPropertySet)) As TestDocument
         Dim doc As New TestDocument
         Dim overview As New Map With {.Name = "Overview", .MapUnits = esriUnits.esriFeet}
-        overview.AddLayer(New FeatureLayer With {.Name = "Districts", .FeatureClass = New FeatureClass("Districts")})
+        overview.AddLayer(New FeatureLayer With {.Name = "Parcels", .FeatureClass = New FeatureClass("Parcels")})
         Dim group As New GroupElement
         group.AddElement(New MapFrame With {.Map = overview, .Geometry = TestDocument.NewEnvelope(1, 7, 4, 10)})
         CType(doc.Document.PageLayout, IGraphicsContainer).AddElement(group, 0)
@@ -124,18 +127,19 @@ Public Class PropertyPageTests
     End Sub
 
     <Fact>
-    Public Sub ChoosingAnotherFrameRebuildsTheLayerList()
+    Public Sub ChoosingAnotherFrameRebuildsTheLayerListAndKeepsALayerOfTheSameName()
         Dim doc = NewDocument(Sub(settings) Return)
         Dim page = Open(doc.Element)
         page.cmbDataFrame.Text = "Overview"
-        Assert.Equal({"<None>", "Districts"}, page.cmbFeatureLayer.Items.Cast(Of String)())
+        Assert.Equal({"<None>", "Parcels"}, page.cmbFeatureLayer.Items.Cast(Of String)())
+        Assert.Equal("Parcels", page.cmbFeatureLayer.Text)
         Assert.Equal("(Feet)", page.lblBufferDistance.Text)
         Assert.Equal("", page.txtExpression.Text)
         Assert.True(page.IsPageDirty)
 
         page.Apply()
         Assert.Equal("Overview", Setting(doc, "DataFrameName"))
-        Assert.Equal("<None>", Setting(doc, "FeatureLayerName"))
+        Assert.Equal("Parcels", Setting(doc, "FeatureLayerName"))
     End Sub
 
     <Theory>
