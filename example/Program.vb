@@ -101,13 +101,15 @@ Friend Class PropertiesWindow
         pages.SetBounds(5, 5, m_page.Width1 + 20, m_page.Height1 + 40)
         Dim ok As New Button With {.Text = "OK"}
         Dim cancel As New Button With {.Text = "Cancel"}
-        For Each button In {ok, cancel, m_apply}
-            button.SetBounds(pages.Right - 255 + 85 * Array.IndexOf({ok, cancel, m_apply}, button), pages.Bottom + 8, 80, 25)
+        Dim buttons = {ok, cancel, m_apply}
+        For i = 0 To buttons.Length - 1
+            buttons(i).SetBounds(pages.Right - 255 + 85 * i, pages.Bottom + 8, 80, 25)
         Next
         AddHandler ok.Click, Sub() Close(True)
         AddHandler cancel.Click, Sub() Close(False)
         AddHandler m_apply.Click, Sub() m_page.Apply()
-        Controls.AddRange({pages, ok, cancel, m_apply})
+        Controls.Add(pages)
+        Controls.AddRange(buttons)
         ClientSize = New Drawing.Size(pages.Right + 5, ok.Bottom + 8)
     End Sub
 

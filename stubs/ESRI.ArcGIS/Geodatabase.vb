@@ -189,8 +189,12 @@ Namespace ESRI.ArcGIS.Geodatabase
             End Get
         End Property
 
+        Friend Function FindRow(oid As Integer) As DataRow
+            Return Data.Select("OBJECTID = " & oid).Single()
+        End Function
+
         Public Overridable Function GetRow(oid As Integer) As IRow Implements ITable.GetRow
-            Return Wrap(Data.Select("OBJECTID = " & oid).Single())
+            Return Wrap(FindRow(oid))
         End Function
     End Class
 
@@ -291,10 +295,12 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Sub
 
         Public Overrides Function GetRow(oid As Integer) As IRow
-            Dim sourceRow = m_source.Data.Select("OBJECTID = " & oid).Single()
+            Dim sourceRow = m_source.FindRow(oid)
             Dim joined = m_destination.Data.Rows.Cast(Of DataRow)().FirstOrDefault(Function(candidate) Equals(candidate(m_destinationKey), sourceRow(m_sourceKey)))
             Dim values = sourceRow.ItemArray.Concat(If(joined?.ItemArray, New Object(m_destination.Data.Columns.Count - 1) {}))
-            Return New Row(Data.LoadDataRow(values.Select(Function(value) If(value, DBNull.Value)).ToArray(), True))
+            Dim joinedRow = Data.NewRow()
+            joinedRow.ItemArray = values.Select(Function(value) If(value, DBNull.Value)).ToArray()
+            Return New Row(joinedRow)
         End Function
     End Class
 

@@ -53,10 +53,21 @@ Namespace ESRI.ArcGIS.Geometry
     Public Interface ITransformation
     End Interface
 
-    ''' <summary>Every geometry of this stand-in can be turned into a NetTopologySuite geometry.</summary>
-    Friend Interface INtsShape
-        Function ToNts() As NtsGeometry
-    End Interface
+    ''' <summary>
+    ''' Every geometry of this stand-in: it can be turned into a NetTopologySuite geometry, which
+    ''' gives its envelope.
+    ''' </summary>
+    Public MustInherit Class GeometryShape
+        Implements IGeometry
+
+        Friend MustOverride Function ToNts() As NtsGeometry
+
+        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
+            Get
+                Return EnvelopeOf(ToNts())
+            End Get
+        End Property
+    End Class
 
     Friend Module Shapes
         Friend ReadOnly Factory As New GeometryFactory()
@@ -70,12 +81,13 @@ Namespace ESRI.ArcGIS.Geometry
 
         ''' <summary>True when the two geometries of this stand-in share at least one point.</summary>
         Friend Function Intersects(first As IGeometry, second As IGeometry) As Boolean
-            Return CType(first, INtsShape).ToNts().Intersects(CType(second, INtsShape).ToNts())
+            Return CType(first, GeometryShape).ToNts().Intersects(CType(second, GeometryShape).ToNts())
         End Function
     End Module
 
     Public Class Point
-        Implements IPoint, ITopologicalOperator, INtsShape
+        Inherits GeometryShape
+        Implements IPoint, ITopologicalOperator
 
         Public Property X As Double Implements IPoint.X
         Public Property Y As Double Implements IPoint.Y
@@ -85,24 +97,19 @@ Namespace ESRI.ArcGIS.Geometry
             Me.Y = y
         End Sub
 
-        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
-            Get
-                Return EnvelopeOf(ToNts())
-            End Get
-        End Property
-
         Public Function Buffer(distance As Double) As IGeometry Implements ITopologicalOperator.Buffer
             Return New Polygon(ToNts().Buffer(distance))
         End Function
 
-        Private Function ToNts() As NtsGeometry Implements INtsShape.ToNts
+        Friend Overrides Function ToNts() As NtsGeometry
             Return Factory.CreatePoint(New Coordinate(X, Y))
         End Function
     End Class
 
     ''' <summary>A rectangle; each corner it gives is a new point.</summary>
     Public Class EnvelopeClass
-        Implements IEnvelope, IArea, INtsShape
+        Inherits GeometryShape
+        Implements IEnvelope, IArea
 
         Public ReadOnly Property XMin As Double Implements IEnvelope.XMin
         Public ReadOnly Property YMin As Double Implements IEnvelope.YMin
@@ -158,26 +165,21 @@ Namespace ESRI.ArcGIS.Geometry
             End Get
         End Property
 
-        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
-            Get
-                Return EnvelopeOf(ToNts())
-            End Get
-        End Property
-
         Private Shared Function NewPoint(x As Double, y As Double) As IPoint
             Dim result As New Point
             result.PutCoords(x, y)
             Return result
         End Function
 
-        Private Function ToNts() As NtsGeometry Implements INtsShape.ToNts
+        Friend Overrides Function ToNts() As NtsGeometry
             Return Factory.ToGeometry(New NetTopologySuite.Geometries.Envelope(XMin, XMax, YMin, YMax))
         End Function
     End Class
 
     ''' <summary>An area, made by the host from well-known text or by a buffer.</summary>
     Public Class Polygon
-        Implements IPolygon, INtsShape
+        Inherits GeometryShape
+        Implements IPolygon
 
         Private ReadOnly m_shape As NtsGeometry
 
@@ -189,31 +191,20 @@ Namespace ESRI.ArcGIS.Geometry
             m_shape = shape
         End Sub
 
-        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
-            Get
-                Return EnvelopeOf(m_shape)
-            End Get
-        End Property
-
-        Private Function ToNts() As NtsGeometry Implements INtsShape.ToNts
+        Friend Overrides Function ToNts() As NtsGeometry
             Return m_shape
         End Function
     End Class
 
     ''' <summary>A line from FromPoint to ToPoint.</summary>
     Public Class Polyline
-        Implements IPolyline, INtsShape
+        Inherits GeometryShape
+        Implements IPolyline
 
         Public Property FromPoint As IPoint Implements IPolyline.FromPoint
         Public Property ToPoint As IPoint Implements IPolyline.ToPoint
 
-        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
-            Get
-                Return EnvelopeOf(ToNts())
-            End Get
-        End Property
-
-        Private Function ToNts() As NtsGeometry Implements INtsShape.ToNts
+        Friend Overrides Function ToNts() As NtsGeometry
             Return Factory.CreateLineString({New Coordinate(FromPoint.X, FromPoint.Y), New Coordinate(ToPoint.X, ToPoint.Y)})
         End Function
     End Class

@@ -43,8 +43,9 @@ Namespace FENDEVEXExpressions
                 txtExpression.SetBounds(10, 190, 390, 90)
                 cmdOK.SetBounds(240, 290, 75, 25)
                 cmdCancel.SetBounds(325, 290, 75, 25)
-                For i = 0 To table.Fields.FieldCount - 1
-                    lstItems.Items.Add("[" & table.Fields.Field(i).Name & "]")
+                Dim fields = table.Fields
+                For i = 0 To fields.FieldCount - 1
+                    lstItems.Items.Add("[" & fields.Field(i).Name & "]")
                 Next
                 For Each name In names
                     lstItems.Items.Add(name)
