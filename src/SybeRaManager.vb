@@ -841,7 +841,7 @@ Public Class SybeRaManager
                                     ' At a break on a space, the space is replaced by the line
                                     ' break, and the spaces that follow are skipped as leading
                                     ' spaces.
-                                    vLineStart = vCount - 1
+                                    vLineStart = Len(sNewExpression)
                                 Else
 
                                     If bHasSpace = True Then
@@ -850,14 +850,14 @@ Public Class SybeRaManager
 
                                         bNewLine = False
                                         bHasSpace = False
-                                        vLineStart = vCount - vIndex
+                                        vLineStart = Len(sNewExpression) - vIndex
                                         vIndex = 0
                                     Else
                                         sNewExpression = Left(sNewExpression, Len(sNewExpression) - 1) & "-" & vbCrLf & Right(sNewExpression, 1) & sCurrent
                                         bNewLine = False
                                         bHasSpace = False
                                         vIndex = 0
-                                        vLineStart = vCount - 1
+                                        vLineStart = Len(sNewExpression) - 2
                                     End If
                                 End If
                             End If

@@ -167,6 +167,7 @@ Public Class ManagerTests
     <Theory>
     <InlineData("abcdefg", 5, "abcd-" & vbCrLf & "efg")>
     <InlineData("ab cde", 4, "ab" & vbCrLf & "cde")>
+    <InlineData("[NAME] zone [ZONE] of $$FRAME_NAME", 12, "Lot A zone" & vbCrLf & "R1 of Layers")>
     <InlineData("abc$$NEWLINEde", 0, "abc$$NEWLINEde")>
     <InlineData("abc", 5, "abc")>
     Public Sub WrapsTheText(expression As String, wrapLength As Short, expected As String)
