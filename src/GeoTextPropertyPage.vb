@@ -601,7 +601,7 @@ Public Class GeoTextPropertyPage
 
         End If
         Me.txtExpression.Text = m_sExpression
-        Me.cmdExpression.Enabled = True
+        Me.cmdExpression.Enabled = Not Me.m_pFeatureLayer Is Nothing
 
         If Me.m_bWrapText Then
             Me.chkWrapText.CheckState = CheckState.Checked

@@ -113,8 +113,9 @@ Public Class SybeRaManager
                 Err.Raise(vbObjectError + 513, "FENDEVEXGeotTextManager.SetTextElement", "Text element no longer has geo-text properties.")
             Else
 
-                ' Set Text Element object property for class
+                ' Set Text Element object property for class, unset until its frame and layer are found
                 m_pTextElement = TextElement
+                m_bTextElementSet = False
 
                 ' Get core geo-text properties
                 pElement = CType(TextElement, IElement)
@@ -402,8 +403,9 @@ Public Class SybeRaManager
         ' whole view.
         pView = pDoc.ActiveView
 
-        '  Check Visible Only and if Feature Layer is not visible
-        If m_bVisibleOnly = True And m_pFeatureLayer.Visible = False Then
+        '  Blank text when the frame or layer is not set, or with Visible Only when the Feature Layer
+        '  is not visible
+        If Not m_bCanDrawText OrElse (m_bVisibleOnly = True And m_pFeatureLayer.Visible = False) Then
             ' Set empty text
             m_pTextElement.Text = " "
             ' Draw Text element
@@ -691,6 +693,7 @@ Public Class SybeRaManager
 
         ' destroy form
         pResourceForm.lstSorter.Items.Clear()
+        pResourceForm.Dispose()
         pResourceForm = Nothing
 
 
@@ -801,8 +804,13 @@ Public Class SybeRaManager
                 Do Until vCount > vEndOfString
                     sCurrent = Mid(sExpression, vCount, 1)
 
-                    ' Check if new line character - reset forced new line, and skip
-                    If sCurrent = vbCrLf Then
+                    ' Check if new line character - keep the forced new line, start the line after it,
+                    ' and skip both its characters
+                    If Mid(sExpression, vCount, 2) = vbCrLf Then
+                        sNewExpression = sNewExpression & vbCrLf
+                        vLineStart = Len(sNewExpression)
+                        bHasSpace = False
+                        vCount = vCount + 1
                         bNewLine = True
                         sCurrent = " "
                     End If

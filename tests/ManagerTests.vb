@@ -96,6 +96,18 @@ Public Class ManagerTests
         Assert.Equal(" ", doc.Update(settings))
     End Sub
 
+    <Theory>
+    <InlineData("DataFrameName")>
+    <InlineData("FeatureLayerName")>
+    Public Sub AnUnsetFrameOrLayerGivesASpace(unset As String)
+        Dim doc As New TestDocument
+        Dim settings = doc.NewSettings("[NAME]")
+        settings.SetProperty(unset, "<None>")
+        Dim text As String = Nothing
+        Assert.Equal("", TestDocument.ErrorOutput(Sub() text = doc.Update(settings)))
+        Assert.Equal(" ", text)
+    End Sub
+
     <Fact>
     Public Sub DefinitionQueryAndSelectionSetLimitTheFeatures()
         Dim doc As New TestDocument
@@ -168,6 +180,7 @@ Public Class ManagerTests
     <InlineData("abcdefg", 5, "abcd-" & vbCrLf & "efg")>
     <InlineData("ab cde", 4, "ab" & vbCrLf & "cde")>
     <InlineData("[NAME] zone [ZONE] of $$FRAME_NAME", 12, "Lot A zone" & vbCrLf & "R1 of Layers")>
+    <InlineData("[NAME]$$NEWLINE[ZONE] of $$FRAME_NAME", 8, "Lot A" & vbCrLf & "R1 of" & vbCrLf & "Layers")>
     <InlineData("abc$$NEWLINEde", 0, "abc$$NEWLINEde")>
     <InlineData("abc", 5, "abc")>
     Public Sub WrapsTheText(expression As String, wrapLength As Short, expected As String)

@@ -199,6 +199,13 @@ Public Class PropertyPageTests
     End Sub
 
     <Fact>
+    Public Sub WithNoLayerTheExpressionBuilderStaysShut()
+        Dim page = Open(NewDocument(Sub(settings) settings.SetProperty("FeatureLayerName", "<None>")).Element)
+        page.SSTabGeoTextProperties.Enabled = True
+        Assert.False(page.cmdExpression.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub ApplyStoresACopyAndUpdatesTheText()
         Dim doc = NewDocument(Sub(settings) Return)
         Dim stored = General_Functions.GetGeoTextProperties(doc.Element)
