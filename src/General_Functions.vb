@@ -321,10 +321,7 @@ Partial Module General_Functions
         'This will return the first layer that matches,
         'so if there is more than one layer by that name
         'it will arbitrarily return one.
-        Dim pFC As IFeatureClass
-        Dim pLayer As ILayer
         Dim pFLayer As IFeatureLayer
-        Dim CompLayer As ICompositeLayer
         Dim lngLayerIndex As Short
 
         ' Only top-level feature layers are checked, and layers inside group or other composite
@@ -348,8 +345,6 @@ Partial Module General_Functions
         'This will return the first layer that matches,
         'so if there is more than one layer by that name
         'it will arbitrarily return one.
-        Dim pFC As IFeatureClass
-        Dim pLayer As ILayer
         Dim pFeatureLayer As IFeatureLayer
         Dim CompLayer As ICompositeLayer
         Dim lngLayerIndex As Short
@@ -375,8 +370,6 @@ Partial Module General_Functions
     End Function
     Private Function FindFeatureLayerInComposite(ByRef pCompLayer As ICompositeLayer, ByRef sLayerName As String) As IFeatureLayer
 
-        Dim pFC As IFeatureClass
-        Dim pLayer As ILayer
         Dim pFLayer As IFeatureLayer
         Dim pFoundLayer As IFeatureLayer
         Dim pCompLayer2 As ICompositeLayer
@@ -623,11 +616,7 @@ Partial Module General_Functions
     End Function
 
     Public Function ExistsInProperties(ByRef pPropertySet As IPropertySet, ByRef pItem As Object, ByRef AsKey As Boolean) As Boolean
-        Dim x
-        Dim v
-        Dim iCount As Integer
         Dim i As Object
-        Dim bFound As Boolean
         Dim vKeys As Object
         Dim vItems As Object
         ExistsInProperties = False
@@ -659,8 +648,6 @@ Partial Module General_Functions
         Dim pDataActiveView As IActiveView
         Dim lXb As Double
         Dim lYb As Double
-        Dim dXm As Double
-        Dim dYm As Double
         Dim pDisplayTransformationPage As IDisplayTransformation
         Dim pDisplayTransformationMap As IDisplayTransformation
 

@@ -93,7 +93,6 @@ Public Class SybeRaManager
     ''' </summary>
     Public Sub SetTextElement(ByRef TextElement As ITextElement)
         Try
-            Dim t As Type
             Dim oApp As Object
             Dim pApp As IApplication
             Dim pElement As IElement
@@ -300,7 +299,6 @@ Public Class SybeRaManager
         iVersion = CType(GeoTextProperties.GetProperty("Version"), Integer)
 
         ' Error checking for geo-text data properties
-        Dim t As Type
         Dim oApp As Object
         Dim pApp As IApplication
         Dim pDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument
@@ -389,7 +387,6 @@ Public Class SybeRaManager
     '                       Core Private Methods
     ' ====================================================================================================
     Private Sub DrawPage()
-        Dim t As Type
         Dim oApp As Object
         Dim pApp As IApplication
         Dim pDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument
@@ -484,10 +481,8 @@ Public Class SybeRaManager
 
         Dim pRow As IRow
         Dim sSearchExpression As String
-        Dim sFENDEVEXExpressionResult As String
         Dim vMapX As Object
         Dim vMapY As Object
-        Dim sSysDate As String
         Dim sSysDateS As String
         Dim sSysDateM As String
         Dim sSysDateL As String
@@ -498,7 +493,6 @@ Public Class SybeRaManager
         Dim sProjectFullName As String
         Dim sProjectPath As String
         Dim sProjectDrive As String
-        Dim sFrameName As String
 
         ' "d" and "t" use the short date and time patterns of the current culture, and "D" and "T"
         ' the long ones.
@@ -510,7 +504,6 @@ Public Class SybeRaManager
         sSysTimeL = TimeOfDay.ToString("T")
 
         ' Set the default variables
-        Dim t As Type
         Dim oApp As Object
         Dim pApp As IApplication
 
@@ -576,15 +569,11 @@ Public Class SybeRaManager
 
         Dim pFeature As IFeature
         Dim pFeatureCursor As IFeatureCursor
-        Dim pQueryFilter As IQueryFilter
-        Dim pSpatialFilter As ISpatialFilter
         Dim pFeatureClass As IFeatureClass
         Dim pFeatureLayerDef As IFeatureLayerDefinition
         Dim sRowValue As String
         Dim pTable As ITable
         Dim pDisplayTable As IDisplayTable
-        Dim pFields2 As IFields2
-        Dim pGeometry As IGeometry
 
         pFeatureLayerDef = CType(pFeatureLayer, IFeatureLayerDefinition)
 
@@ -721,19 +710,12 @@ Public Class SybeRaManager
     Private Function SpatialQuery(ByRef pFeatureLayer As ESRI.ArcGIS.Carto.IFeatureLayer, ByRef searchGeometry As IGeometry, _
            ByRef spatialRelation As esriSpatialRelEnum, Optional ByRef whereClause As String = "") As IFeatureCursor
 
-        Dim t As Type
-        Dim oApp As Object
-        Dim pApp As IApplication
         Dim pFeatureClass As IFeatureClass
         Dim pFeatureLayerDef As IFeatureLayerDefinition
         Dim pFeatureCursor As IFeatureCursor
         Dim pQueryFilter As IQueryFilter
         Dim pSpatialFilter As ISpatialFilter
-        Dim pFeatureSelection As IFeatureSelection
-        Dim pLayer As ILayer
         Dim pSelectionSet As ISelectionSet
-        Dim pGeoDataset As IGeoDataset
-        Dim pTable As ITable
 
         pFeatureClass = pFeatureLayer.FeatureClass
 
