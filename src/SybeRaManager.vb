@@ -44,7 +44,7 @@ Public Class SybeRaManager
     Private m_bTextElementSet As Boolean = False
     Private m_pTextElement As ITextElement 'TextElement to operate on
     ' -------------- Basic geo-Text properties ----------------------
-    Private GeoTextProperties As IPropertySet              'geo-Text properties from TextElement object   
+    Private m_pGeoTextProperties As IPropertySet              'geo-Text properties from TextElement object   
     '-----------------------------------------------------
     Private m_pDataFrame As IMapFrame
     Private m_pFeatureLayer As IFeatureLayer
@@ -80,7 +80,7 @@ Public Class SybeRaManager
     Public Sub Reset()
         ' Only the references and the set flag are cleared, and the cached settings remain.
         ' UpdateText refuses to draw until SetTextElement is called again.
-        GeoTextProperties = Nothing
+        m_pGeoTextProperties = Nothing
         m_pTextElement = Nothing
         m_pFeatureLayer = Nothing
         m_pDataFrame = Nothing
@@ -123,38 +123,38 @@ Public Class SybeRaManager
                 ' Settings live two property sets deep: CustomProperty, then "SelriNexProperties",
                 ' then "GeoTextProperties".
                 pPropertySet = pCustomProperty.GetProperty("SelriNexProperties")
-                GeoTextProperties = pPropertySet.GetProperty("GeoTextProperties")
+                m_pGeoTextProperties = pPropertySet.GetProperty("GeoTextProperties")
 
                 ' Retrieve element properties
-                m_sDataFrameName = CType(GeoTextProperties.GetProperty("DataFrameName"), String)
-                m_sFeatureLayerName = CType(GeoTextProperties.GetProperty("FeatureLayerName"), String)
-                m_sExpression = CType(GeoTextProperties.GetProperty("Expression"), String)
-                m_bWrapText = CType(GeoTextProperties.GetProperty("WrapText"), Boolean)
-                m_iWrapLength = CType(GeoTextProperties.GetProperty("WrapLength"), Short)
-                m_sQueryPointType = CType(GeoTextProperties.GetProperty("QueryPointType"), String)
-                m_dQueryPointX = CType(GeoTextProperties.GetProperty("QueryPointX"), Double)
-                m_dQueryPointY = CType(GeoTextProperties.GetProperty("QueryPointY"), Double)
-                m_iQueryPointFrame = CType(GeoTextProperties.GetProperty("QueryPointFrame"), Short)
-                m_bOffsetQueryPoint = CType(GeoTextProperties.GetProperty("OffsetQueryPoint"), Boolean)
-                m_dOffsetX = CType(GeoTextProperties.GetProperty("OffsetX"), Double)
-                m_dOffsetY = CType(GeoTextProperties.GetProperty("OffsetY"), Double)
+                m_sDataFrameName = CType(m_pGeoTextProperties.GetProperty("DataFrameName"), String)
+                m_sFeatureLayerName = CType(m_pGeoTextProperties.GetProperty("FeatureLayerName"), String)
+                m_sExpression = CType(m_pGeoTextProperties.GetProperty("Expression"), String)
+                m_bWrapText = CType(m_pGeoTextProperties.GetProperty("WrapText"), Boolean)
+                m_iWrapLength = CType(m_pGeoTextProperties.GetProperty("WrapLength"), Short)
+                m_sQueryPointType = CType(m_pGeoTextProperties.GetProperty("QueryPointType"), String)
+                m_dQueryPointX = CType(m_pGeoTextProperties.GetProperty("QueryPointX"), Double)
+                m_dQueryPointY = CType(m_pGeoTextProperties.GetProperty("QueryPointY"), Double)
+                m_iQueryPointFrame = CType(m_pGeoTextProperties.GetProperty("QueryPointFrame"), Short)
+                m_bOffsetQueryPoint = CType(m_pGeoTextProperties.GetProperty("OffsetQueryPoint"), Boolean)
+                m_dOffsetX = CType(m_pGeoTextProperties.GetProperty("OffsetX"), Double)
+                m_dOffsetY = CType(m_pGeoTextProperties.GetProperty("OffsetY"), Double)
 
                 '--- Added version 1.0.1
-                m_bBufferQueryPoint = CType(GeoTextProperties.GetProperty("BufferQueryPoint"), Boolean)
-                m_dBufferDistance = CType(GeoTextProperties.GetProperty("BufferDistance"), Double)
+                m_bBufferQueryPoint = CType(m_pGeoTextProperties.GetProperty("BufferQueryPoint"), Boolean)
+                m_dBufferDistance = CType(m_pGeoTextProperties.GetProperty("BufferDistance"), Double)
 
 
                 '--- Added version **
-                m_bVisibleOnly = CType(GeoTextProperties.GetProperty("VisibleOnly"), Boolean)
+                m_bVisibleOnly = CType(m_pGeoTextProperties.GetProperty("VisibleOnly"), Boolean)
 
                 '--- Added version **
-                m_bExtractSingle = CType(GeoTextProperties.GetProperty("ExtractSingle"), Boolean)
-                m_bDelimeterNewLine = CType(GeoTextProperties.GetProperty("DelimeterNewLine"), Boolean)
-                m_sDelimeter = CType(GeoTextProperties.GetProperty("Delimeter"), String)
-                m_bSubstituteNoFeature = CType(GeoTextProperties.GetProperty("SubstituteNoFeature"), Boolean)
-                m_sSubstituteText = CType(GeoTextProperties.GetProperty("SubstituteText"), String)
+                m_bExtractSingle = CType(m_pGeoTextProperties.GetProperty("ExtractSingle"), Boolean)
+                m_bDelimeterNewLine = CType(m_pGeoTextProperties.GetProperty("DelimeterNewLine"), Boolean)
+                m_sDelimeter = CType(m_pGeoTextProperties.GetProperty("Delimeter"), String)
+                m_bSubstituteNoFeature = CType(m_pGeoTextProperties.GetProperty("SubstituteNoFeature"), Boolean)
+                m_sSubstituteText = CType(m_pGeoTextProperties.GetProperty("SubstituteText"), String)
 
-                Dim iVersion As Integer = CType(GeoTextProperties.GetProperty("Version"), Integer)
+                Dim iVersion As Integer = CType(m_pGeoTextProperties.GetProperty("Version"), Integer)
 
                 ' Error checking for geo-text data properties
                 ' If Data frame name is Not set, then insert blank Text
@@ -236,7 +236,7 @@ Public Class SybeRaManager
         Dim bExtractSingle As Boolean
         Dim bSubstituteNoFeature As Boolean
         Dim bWrapText As Boolean
-        Dim dOffsetYy As Double
+        Dim dOffsetY As Double
         Dim dOffsetX As Double
         Dim dQueryPointX As Double
         Dim dQueryPointY As Double
@@ -248,7 +248,7 @@ Public Class SybeRaManager
         Dim sExpression As String
         Dim sQueryPointType As String
         Dim sDelimeter As String
-        Dim sSubSituteText As String
+        Dim sSubstituteText As String
         Dim iVersion As Integer
 
         Dim bCanDrawText As Boolean = False
@@ -265,45 +265,45 @@ Public Class SybeRaManager
         Dim pElementProperties As IElementProperties = CType(pElement, IElementProperties)
         Dim pCustomProperty As IPropertySet = pElementProperties.CustomProperty
         Dim pPropertySet As IPropertySet = pCustomProperty.GetProperty("SelriNexProperties")
-        Dim GeoTextProperties As IPropertySet = pPropertySet.GetProperty("GeoTextProperties")
+        Dim pGeoTextProperties As IPropertySet = pPropertySet.GetProperty("GeoTextProperties")
 
         ' Retrieve element properties
-        sDataFrameName = CType(GeoTextProperties.GetProperty("DataFrameName"), String)
-        sFeatureLayerName = CType(GeoTextProperties.GetProperty("FeatureLayerName"), String)
-        sExpression = CType(GeoTextProperties.GetProperty("Expression"), String)
-        bWrapText = CType(GeoTextProperties.GetProperty("WrapText"), Boolean)
-        iWrapLength = CType(GeoTextProperties.GetProperty("WrapLength"), Short)
-        sQueryPointType = CType(GeoTextProperties.GetProperty("QueryPointType"), String)
-        dQueryPointX = CType(GeoTextProperties.GetProperty("QueryPointX"), Double)
-        dQueryPointY = CType(GeoTextProperties.GetProperty("QueryPointY"), Double)
-        iQueryPointFrame = CType(GeoTextProperties.GetProperty("QueryPointFrame"), Short)
-        bOffsetQueryPoint = CType(GeoTextProperties.GetProperty("OffsetQueryPoint"), Boolean)
-        dOffsetX = CType(GeoTextProperties.GetProperty("OffsetX"), Double)
-        dOffsetYy = CType(GeoTextProperties.GetProperty("OffsetY"), Double)
+        sDataFrameName = CType(pGeoTextProperties.GetProperty("DataFrameName"), String)
+        sFeatureLayerName = CType(pGeoTextProperties.GetProperty("FeatureLayerName"), String)
+        sExpression = CType(pGeoTextProperties.GetProperty("Expression"), String)
+        bWrapText = CType(pGeoTextProperties.GetProperty("WrapText"), Boolean)
+        iWrapLength = CType(pGeoTextProperties.GetProperty("WrapLength"), Short)
+        sQueryPointType = CType(pGeoTextProperties.GetProperty("QueryPointType"), String)
+        dQueryPointX = CType(pGeoTextProperties.GetProperty("QueryPointX"), Double)
+        dQueryPointY = CType(pGeoTextProperties.GetProperty("QueryPointY"), Double)
+        iQueryPointFrame = CType(pGeoTextProperties.GetProperty("QueryPointFrame"), Short)
+        bOffsetQueryPoint = CType(pGeoTextProperties.GetProperty("OffsetQueryPoint"), Boolean)
+        dOffsetX = CType(pGeoTextProperties.GetProperty("OffsetX"), Double)
+        dOffsetY = CType(pGeoTextProperties.GetProperty("OffsetY"), Double)
 
         '--- Added version 1.0.1
-        bBufferQueryPoint = CType(GeoTextProperties.GetProperty("BufferQueryPoint"), Boolean)
-        dBufferDistance = CType(GeoTextProperties.GetProperty("BufferDistance"), Double)
+        bBufferQueryPoint = CType(pGeoTextProperties.GetProperty("BufferQueryPoint"), Boolean)
+        dBufferDistance = CType(pGeoTextProperties.GetProperty("BufferDistance"), Double)
 
 
         '--- Added version **
-        bVisibleOnly = CType(GeoTextProperties.GetProperty("VisibleOnly"), Boolean)
+        bVisibleOnly = CType(pGeoTextProperties.GetProperty("VisibleOnly"), Boolean)
 
         '--- Added version **
-        bExtractSingle = CType(GeoTextProperties.GetProperty("ExtractSingle"), Boolean)
-        bDelimeterNewLine = CType(GeoTextProperties.GetProperty("DelimeterNewLine"), Boolean)
-        sDelimeter = CType(GeoTextProperties.GetProperty("Delimeter"), String)
-        bSubstituteNoFeature = CType(GeoTextProperties.GetProperty("SubstituteNoFeature"), Boolean)
-        sSubSituteText = CType(GeoTextProperties.GetProperty("SubstituteText"), String)
+        bExtractSingle = CType(pGeoTextProperties.GetProperty("ExtractSingle"), Boolean)
+        bDelimeterNewLine = CType(pGeoTextProperties.GetProperty("DelimeterNewLine"), Boolean)
+        sDelimeter = CType(pGeoTextProperties.GetProperty("Delimeter"), String)
+        bSubstituteNoFeature = CType(pGeoTextProperties.GetProperty("SubstituteNoFeature"), Boolean)
+        sSubstituteText = CType(pGeoTextProperties.GetProperty("SubstituteText"), String)
 
-        iVersion = CType(GeoTextProperties.GetProperty("Version"), Integer)
+        iVersion = CType(pGeoTextProperties.GetProperty("Version"), Integer)
 
         ' Error checking for geo-text data properties
         Dim oApp As Object
         Dim pApp As IApplication
         Dim pDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument
-        Dim pDataFrame2 As ESRI.ArcGIS.Carto.IMapFrame
-        Dim pFeatureLayer2 As ESRI.ArcGIS.Carto.IFeatureLayer
+        Dim pDataFrame As ESRI.ArcGIS.Carto.IMapFrame
+        Dim pFeatureLayer As ESRI.ArcGIS.Carto.IFeatureLayer
 
         ' Get common application object and document hooks
         oApp = CreateObject("esriFramework.AppRef")
@@ -317,8 +317,8 @@ Public Class SybeRaManager
         End If
 
         ' First Check if parent data frame still exists
-        pDataFrame2 = General_Functions.FindDataFrame(pDoc, sDataFrameName)
-        If pDataFrame2 Is Nothing Then
+        pDataFrame = General_Functions.FindDataFrame(pDoc, sDataFrameName)
+        If pDataFrame Is Nothing Then
             bCanDrawText = False
             Exit Function
         End If
@@ -330,8 +330,8 @@ Public Class SybeRaManager
         End If
 
         ' Next Check if parent feature layer still exists
-        pFeatureLayer2 = General_Functions.FindFeatureLayer(sFeatureLayerName, pDataFrame2.Map)
-        If pFeatureLayer2 Is Nothing Then
+        pFeatureLayer = General_Functions.FindFeatureLayer(sFeatureLayerName, pDataFrame.Map)
+        If pFeatureLayer Is Nothing Then
             bCanDrawText = False
             Exit Function
         End If
@@ -895,7 +895,7 @@ Public Class SybeRaManager
         If m_sQueryPointType = "Label" Then
             pElement = CType(m_pTextElement, IElement)
             ' Use Text Element lower left coordinate
-            pNewPoint = pElement.Geometry.Envelope.Envelope.LowerLeft
+            pNewPoint = pElement.Geometry.Envelope.LowerLeft
 
         ElseIf m_sQueryPointType = "Frame" Then
             pElement = CType(m_pDataFrame, IElement)
@@ -907,49 +907,49 @@ Public Class SybeRaManager
             ' keeps the new Point, whose coordinates were never set.
             If iQueryPointFrame = 0 Then
                 ' use upper left coordinate
-                pNewPoint = pElement.Geometry.Envelope.Envelope.UpperLeft
+                pNewPoint = pElement.Geometry.Envelope.UpperLeft
 
             ElseIf iQueryPointFrame = 1 Then
                 ' use upper center coordinate
-                dX = pElement.Geometry.Envelope.Envelope.UpperLeft.X + pElement.Geometry.Envelope.Envelope.Width / 2
-                dY = pElement.Geometry.Envelope.Envelope.UpperLeft.Y
+                dX = pElement.Geometry.Envelope.UpperLeft.X + pElement.Geometry.Envelope.Width / 2
+                dY = pElement.Geometry.Envelope.UpperLeft.Y
                 pNewPoint.PutCoords(dX, dY)
 
             ElseIf iQueryPointFrame = 2 Then
                 ' use upper right coordinate
-                pNewPoint = pElement.Geometry.Envelope.Envelope.UpperRight
+                pNewPoint = pElement.Geometry.Envelope.UpperRight
 
             ElseIf iQueryPointFrame = 3 Then
                 ' use center left coordinate
-                dX = pElement.Geometry.Envelope.Envelope.LowerLeft.X
-                dY = pElement.Geometry.Envelope.Envelope.LowerLeft.Y + pElement.Geometry.Envelope.Envelope.Height / 2
+                dX = pElement.Geometry.Envelope.LowerLeft.X
+                dY = pElement.Geometry.Envelope.LowerLeft.Y + pElement.Geometry.Envelope.Height / 2
                 pNewPoint.PutCoords(dX, dY)
 
             ElseIf iQueryPointFrame = 4 Then
                 ' use center coordinate
-                dX = pElement.Geometry.Envelope.Envelope.LowerLeft.X + pElement.Geometry.Envelope.Envelope.Width / 2
-                dY = pElement.Geometry.Envelope.Envelope.LowerLeft.Y + pElement.Geometry.Envelope.Envelope.Height / 2
+                dX = pElement.Geometry.Envelope.LowerLeft.X + pElement.Geometry.Envelope.Width / 2
+                dY = pElement.Geometry.Envelope.LowerLeft.Y + pElement.Geometry.Envelope.Height / 2
                 pNewPoint.PutCoords(dX, dY)
 
             ElseIf iQueryPointFrame = 5 Then
                 ' use center right coordinate
-                dX = pElement.Geometry.Envelope.Envelope.LowerLeft.X + pElement.Geometry.Envelope.Envelope.Width
-                dY = pElement.Geometry.Envelope.Envelope.LowerLeft.Y + pElement.Geometry.Envelope.Envelope.Height / 2
+                dX = pElement.Geometry.Envelope.LowerLeft.X + pElement.Geometry.Envelope.Width
+                dY = pElement.Geometry.Envelope.LowerLeft.Y + pElement.Geometry.Envelope.Height / 2
                 pNewPoint.PutCoords(dX, dY)
 
             ElseIf iQueryPointFrame = 6 Then
                 ' use lower left coordinate
-                pNewPoint = pElement.Geometry.Envelope.Envelope.LowerLeft
+                pNewPoint = pElement.Geometry.Envelope.LowerLeft
 
             ElseIf iQueryPointFrame = 7 Then
                 ' use lower center coordinate
-                dX = pElement.Geometry.Envelope.Envelope.LowerLeft.X + pElement.Geometry.Envelope.Envelope.Width / 2
-                dY = pElement.Geometry.Envelope.Envelope.LowerLeft.Y
+                dX = pElement.Geometry.Envelope.LowerLeft.X + pElement.Geometry.Envelope.Width / 2
+                dY = pElement.Geometry.Envelope.LowerLeft.Y
                 pNewPoint.PutCoords(dX, dY)
 
             ElseIf iQueryPointFrame = 8 Then
                 ' use lower right coordinate
-                pNewPoint = pElement.Geometry.Envelope.Envelope.LowerRight
+                pNewPoint = pElement.Geometry.Envelope.LowerRight
             End If
 
         Else
