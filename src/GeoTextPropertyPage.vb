@@ -145,7 +145,7 @@ Public Class GeoTextPropertyPage
     ''' </summary>
     Public Overloads Function Applies(ByVal objects As ESRI.ArcGIS.esriSystem.ISet) As Boolean Implements IComPropertyPage.Applies
 
-        Dim m_bApplies As Boolean
+        Dim bApplies As Boolean
 
         If objects Is Nothing Then Return False
 
@@ -153,7 +153,7 @@ Public Class GeoTextPropertyPage
 
         If objects.Count = 0 Then Return False
 
-        m_bApplies = False
+        bApplies = False
 
         ' Reset so the walk always starts at the first object, whatever an earlier enumeration
         ' left behind.
@@ -164,7 +164,7 @@ Public Class GeoTextPropertyPage
             If TypeOf obj Is ESRI.ArcGIS.Carto.ITextElement Then
 
                 If General_Functions.HasGeoTextProperties(CType(obj, ESRI.ArcGIS.Carto.ITextElement)) Then
-                    m_bApplies = True
+                    bApplies = True
                     Exit Do
                 End If
 
@@ -174,7 +174,7 @@ Public Class GeoTextPropertyPage
 
         Loop
 
-        Return m_bApplies
+        Return bApplies
 
     End Function
 
@@ -183,8 +183,7 @@ Public Class GeoTextPropertyPage
     ''' </summary>
     Public Overloads Sub Apply() Implements IComPropertyPage.Apply
 
-        Dim _ignoreFlag As Object
-        Dim _SybeRaManager As SybeRa.SybeRaManager
+        Dim pSybeRaManager As SybeRa.SybeRaManager
 
         If Not m_dirtyFlag Then Exit Sub
 
@@ -196,14 +195,14 @@ Public Class GeoTextPropertyPage
         pNewProperties = CType(pObjectCopy.Copy(m_GeoTextProperties), ESRI.ArcGIS.esriSystem.IPropertySet)
 
         'set the new properties
-        _ignoreFlag = General_Functions.SetGeoTextProperties(m_TextElement, pNewProperties)
+        Call General_Functions.SetGeoTextProperties(m_TextElement, pNewProperties)
 
         'redraw the Text Element  
-        _SybeRaManager = New SybeRa.SybeRaManager
-        _SybeRaManager.SetTextElement(m_TextElement)
+        pSybeRaManager = New SybeRa.SybeRaManager
+        pSybeRaManager.SetTextElement(m_TextElement)
         ' The properties are stored either way, but the text is redrawn only when CanDrawText
         ' allows it.
-        If _SybeRaManager.CanDrawText(m_TextElement) Then _SybeRaManager.UpdateText()
+        If pSybeRaManager.CanDrawText(m_TextElement) Then pSybeRaManager.UpdateText()
 
         SetPageDirty(False)
 
@@ -459,11 +458,11 @@ Public Class GeoTextPropertyPage
     Private Sub PopulateForm()
 
         'initalize the options in the  combo boxes
-        Dim m_pApp As Object
+        Dim oApp As Object
         ' AppRef returns the application this code is running in, giving access to its document
         ' and page layout.
-        m_pApp = CreateObject("esriFramework.AppRef")
-        Dim pApp As IApplication = CType(m_pApp, IApplication)
+        oApp = CreateObject("esriFramework.AppRef")
+        Dim pApp As IApplication = CType(oApp, IApplication)
         Dim pMxDoc As IMxDocument = CType(pApp.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument)
 
         Dim pPageLayout As IPageLayout = pMxDoc.PageLayout
@@ -480,7 +479,7 @@ Public Class GeoTextPropertyPage
         Me.cmbDataFrame.SelectedIndex = 0
         Me.cmbFeatureLayer.SelectedIndex = 0
 
-        Dim m_sFeatureLayer As String
+        Dim sFeatureLayer As String
 
         Me.cmbQueryFramePosition.Items.Clear()
         ' These replace the designer's list. QueryPointFrame stores the selected index, so the
@@ -501,40 +500,40 @@ Public Class GeoTextPropertyPage
         'get a collection of the data frames on the layout
         GetDataFrames(pPageLayout)
 
-        Dim m_bFound As Boolean = False
+        Dim bFoundDataFrame As Boolean = False
         Dim i As Integer
-        Dim m_lMapFrameIndex As Integer
-        Dim m_pMapFrame As ESRI.ArcGIS.Carto.IMapFrame
-        Dim m_pElement As ESRI.ArcGIS.Carto.IElement
-        Dim m_pElementProps As IElementProperties
-        Dim m_sElementName As String
+        Dim lMapFrameIndex As Integer
+        Dim pMapFrame As ESRI.ArcGIS.Carto.IMapFrame
+        Dim pElement As ESRI.ArcGIS.Carto.IElement
+        Dim pElementProps As IElementProperties
+        Dim sElementName As String
 
         ' Collection items are numbered from 1, hence the loop runs from 1 to Count.
         For i = 1 To Me.m_pDataFrames.Count
 
-            m_pMapFrame = CType(Me.m_pDataFrames.Item(i), ESRI.ArcGIS.Carto.IMapFrame)
-            m_pElement = CType(m_pMapFrame, IElement)
-            m_pElementProps = CType(m_pElement, IElementProperties)
-            m_sElementName = m_pElementProps.Name
+            pMapFrame = CType(Me.m_pDataFrames.Item(i), ESRI.ArcGIS.Carto.IMapFrame)
+            pElement = CType(pMapFrame, IElement)
+            pElementProps = CType(pElement, IElementProperties)
+            sElementName = pElementProps.Name
 
             ' If several frames share the stored name, the last one wins, because the index and
             ' frame are overwritten on each match.
-            If m_sElementName = m_sDataFrameName Then
+            If sElementName = m_sDataFrameName Then
 
-                m_pDataFrame = CType(m_pMapFrame, ESRI.ArcGIS.Carto.IMapFrame)
-                m_bFound = True
-                m_lMapFrameIndex = i
+                m_pDataFrame = pMapFrame
+                bFoundDataFrame = True
+                lMapFrameIndex = i
 
             End If
-            Me.cmbDataFrame.Items.Add(m_sElementName)
+            Me.cmbDataFrame.Items.Add(sElementName)
 
         Next i
 
-        If m_bFound Then
+        If bFoundDataFrame Then
 
             ' Valid only because "<None>" shifts the frames by one; see the note at the "<None>"
             ' entry.
-            Me.cmbDataFrame.SelectedIndex = m_lMapFrameIndex
+            Me.cmbDataFrame.SelectedIndex = lMapFrameIndex
             Me.m_bValidDataFrame = True
 
             ' The buffer is measured in the map units of the chosen frame. The query point and
@@ -569,17 +568,17 @@ Public Class GeoTextPropertyPage
 
         'show the feature layer that was selected
 
-        Dim p_bFound As Boolean = False
+        Dim bFoundFeatureLayer As Boolean = False
         ' Layers are matched by name only. A stored name of "<None>" also matches item 0, so
-        ' p_bFound is then True as well.
+        ' bFoundFeatureLayer is then True as well.
         For i = 0 To Me.cmbFeatureLayer.Items.Count - 1
-            m_sFeatureLayer = Me.cmbFeatureLayer.Items.Item(i).ToString
-            If m_sFeatureLayer = m_sFeatureLayerName Then
+            sFeatureLayer = Me.cmbFeatureLayer.Items.Item(i).ToString
+            If sFeatureLayer = m_sFeatureLayerName Then
 
-                p_bFound = True
-                Me.cmbFeatureLayer.Text = m_sFeatureLayer
+                bFoundFeatureLayer = True
+                Me.cmbFeatureLayer.Text = sFeatureLayer
 
-                If Not m_sFeatureLayer = "<None>" Then
+                If Not sFeatureLayer = "<None>" Then
 
                     'this is where you  should set the feature layer object
                     Me.m_pFeatureLayer = General_Functions.FindFeatureLayer(m_sFeatureLayerName, Me.m_pDataFrame.Map)
@@ -588,7 +587,7 @@ Public Class GeoTextPropertyPage
             End If
         Next i
 
-        Me.m_bValidLayer = p_bFound
+        Me.m_bValidLayer = bFoundFeatureLayer
 
         ' With only "<None>" in the list there is no frame to choose, so the combo is disabled.
         If Me.cmbDataFrame.Items.Count <= 1 Then
@@ -674,12 +673,12 @@ Public Class GeoTextPropertyPage
     ''' </summary>
     Private Sub GetDataFrames(ByRef PageLayout As IPageLayout)
 
-        Dim m_lGroupIndex As Integer
+        Dim lGroupIndex As Integer
         Dim pElement As IElement
         Dim pInnerElement As IElement
         Dim pGraphicsContainer As IGraphicsContainer
         Dim pEnumElement As IEnumElement
-        Dim m_pMapFrame As IMapFrame
+        Dim pMapFrame As IMapFrame
         Dim pGroupElement As IGroupElement
         Dim pGroupElementElement As IElement
 
@@ -691,8 +690,8 @@ Public Class GeoTextPropertyPage
 
             If TypeOf pElement Is IMapFrame Then
 
-                m_pMapFrame = CType(pElement, IMapFrame)
-                Me.m_pDataFrames.Add(m_pMapFrame)
+                pMapFrame = CType(pElement, IMapFrame)
+                Me.m_pDataFrames.Add(pMapFrame)
 
             ElseIf TypeOf pElement Is IEnumElement Then
 
@@ -703,8 +702,8 @@ Public Class GeoTextPropertyPage
                 Do While Not pInnerElement Is Nothing
 
                     If TypeOf pInnerElement Is IMapFrame Then
-                        m_pMapFrame = CType(pInnerElement, IMapFrame)
-                        Me.m_pDataFrames.Add(m_pMapFrame)
+                        pMapFrame = CType(pInnerElement, IMapFrame)
+                        Me.m_pDataFrames.Add(pMapFrame)
                     End If
 
                     pInnerElement = pEnumElement.Next
@@ -715,17 +714,17 @@ Public Class GeoTextPropertyPage
 
                 pGroupElement = CType(pElement, IGroupElement)
 
-                For m_lGroupIndex = 0 To pGroupElement.ElementCount - 1
+                For lGroupIndex = 0 To pGroupElement.ElementCount - 1
 
-                    pGroupElementElement = pGroupElement.Element(m_lGroupIndex)
+                    pGroupElementElement = pGroupElement.Element(lGroupIndex)
                     If TypeOf pGroupElementElement Is IMapFrame Then
 
-                        m_pMapFrame = CType(pGroupElementElement, IMapFrame)
-                        Me.m_pDataFrames.Add(m_pMapFrame)
+                        pMapFrame = CType(pGroupElementElement, IMapFrame)
+                        Me.m_pDataFrames.Add(pMapFrame)
 
                     End If
 
-                Next m_lGroupIndex
+                Next lGroupIndex
 
             End If
 
@@ -937,62 +936,62 @@ Public Class GeoTextPropertyPage
     ''' </summary>
     Private Sub cmdExpression_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdExpression.Click
 
-        Dim m_sExpression As String
-        Dim m_sDataFrame As ESRI.ArcGIS.Carto.IMapFrame
-        Dim m_pDisplayTable As ESRI.ArcGIS.Carto.IDisplayTable
-        Dim m_pTable As ESRI.ArcGIS.Geodatabase.ITable
-        Dim m_pFieldNames As Collection
-        Dim m_pExpressionConstants As Collection
-        Dim m_pFeatureClass As ESRI.ArcGIS.Geodatabase.IFeatureClass
+        Dim sExpression As String
+        Dim pDataFrame As ESRI.ArcGIS.Carto.IMapFrame
+        Dim pDisplayTable As ESRI.ArcGIS.Carto.IDisplayTable
+        Dim pTable As ESRI.ArcGIS.Geodatabase.ITable
+        Dim pFieldNames As Collection
+        Dim pExpressionConstants As Collection
+        Dim pFeatureClass As ESRI.ArcGIS.Geodatabase.IFeatureClass
 
         m_pExpressionBuilder = New FENDEVEXExpressions.FENDEVEXExpressionEvaluator
 
-        Dim m_pApp As Object
-        m_pApp = CreateObject("esriFramework.AppRef")
-        Dim pApp As IApplication = CType(m_pApp, IApplication)
+        Dim oApp As Object
+        oApp = CreateObject("esriFramework.AppRef")
+        Dim pApp As IApplication = CType(oApp, IApplication)
 
-        m_pFieldNames = New Collection
-        m_pExpressionConstants = New Collection
+        pFieldNames = New Collection
+        pExpressionConstants = New Collection
 
         'add the table constants
-        m_pFieldNames.Add("$$MAPX")
-        m_pFieldNames.Add("$$MAPY")
-        m_pFieldNames.Add("$$DATE")
-        m_pFieldNames.Add("$$DATE_SHORT")
-        m_pFieldNames.Add("$$DATE_MEDIUM")
-        m_pFieldNames.Add("$$DATE_LONG")
-        m_pFieldNames.Add("$$TIME_SHORT")
-        m_pFieldNames.Add("$$TIME_MEDIUM")
-        m_pFieldNames.Add("$$TIME_LONG")
-        m_pFieldNames.Add("$$FRAME_NAME")
+        pFieldNames.Add("$$MAPX")
+        pFieldNames.Add("$$MAPY")
+        pFieldNames.Add("$$DATE")
+        pFieldNames.Add("$$DATE_SHORT")
+        pFieldNames.Add("$$DATE_MEDIUM")
+        pFieldNames.Add("$$DATE_LONG")
+        pFieldNames.Add("$$TIME_SHORT")
+        pFieldNames.Add("$$TIME_MEDIUM")
+        pFieldNames.Add("$$TIME_LONG")
+        pFieldNames.Add("$$FRAME_NAME")
 
         'add the explanations for the table constants
-        m_pExpressionConstants.Add("Geo-Text query point's X Coordiante", "$$MAPX")
-        m_pExpressionConstants.Add("Geo-Text query point's Y Coordiante", "$$MAPY")
-        m_pExpressionConstants.Add("Today's Date", "$$DATE")
-        m_pExpressionConstants.Add("Today's Date - Short Format", "$$DATE_SHORT")
-        m_pExpressionConstants.Add("Today's Date - Medium Format", "$$DATE_MEDIUM")
-        m_pExpressionConstants.Add("Today's Date - Long Format", "$$DATE_LONG")
-        m_pExpressionConstants.Add("Current Time - Short Format", "$$TIME_SHORT")
-        m_pExpressionConstants.Add("Current Time - Medium Format", "$$TIME_MEDIUM")
-        m_pExpressionConstants.Add("Current Time - Long Format", "$$TIME_LONG")
-        m_pExpressionConstants.Add("Name of map series data frame", "$$FRAME_NAME")
+        pExpressionConstants.Add("Geo-Text query point's X Coordiante", "$$MAPX")
+        pExpressionConstants.Add("Geo-Text query point's Y Coordiante", "$$MAPY")
+        pExpressionConstants.Add("Today's Date", "$$DATE")
+        pExpressionConstants.Add("Today's Date - Short Format", "$$DATE_SHORT")
+        pExpressionConstants.Add("Today's Date - Medium Format", "$$DATE_MEDIUM")
+        pExpressionConstants.Add("Today's Date - Long Format", "$$DATE_LONG")
+        pExpressionConstants.Add("Current Time - Short Format", "$$TIME_SHORT")
+        pExpressionConstants.Add("Current Time - Medium Format", "$$TIME_MEDIUM")
+        pExpressionConstants.Add("Current Time - Long Format", "$$TIME_LONG")
+        pExpressionConstants.Add("Name of map series data frame", "$$FRAME_NAME")
 
-        m_pFieldNames.Add("$$PROJECT_NAME")
-        m_pFieldNames.Add("$$PROJECT_FULLNAME")
-        m_pFieldNames.Add("$$PROJECT_PATH")
-        m_pFieldNames.Add("$$PROJECT_DRIVE")
-        m_pExpressionConstants.Add("Name of current project (MXD)", "$$PROJECT_NAME")
-        m_pExpressionConstants.Add("Name of current project (MXD) with file path", "$$PROJECT_FULLNAME")
-        m_pExpressionConstants.Add("File path where current project (MXD) is stored", "$$PROJECT_PATH")
-        m_pExpressionConstants.Add("Drive letter where current project (MXD) is stored", "$$PROJECT_DRIVE")
+        pFieldNames.Add("$$PROJECT_NAME")
+        pFieldNames.Add("$$PROJECT_FULLNAME")
+        pFieldNames.Add("$$PROJECT_PATH")
+        pFieldNames.Add("$$PROJECT_DRIVE")
+        pExpressionConstants.Add("Name of current project (MXD)", "$$PROJECT_NAME")
+        pExpressionConstants.Add("Name of current project (MXD) with file path", "$$PROJECT_FULLNAME")
+        pExpressionConstants.Add("File path where current project (MXD) is stored", "$$PROJECT_PATH")
+        pExpressionConstants.Add("Drive letter where current project (MXD) is stored", "$$PROJECT_DRIVE")
 
         Dim pMxDoc As IMxDocument = CType(pApp.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument)
         ' The frame is looked up again by name in the current document, so a frame removed since
         ' activation is caught here.
-        m_sDataFrame = General_Functions.FindDataFrame(pMxDoc, m_sDataFrameName)
+        pDataFrame = General_Functions.FindDataFrame(pMxDoc, m_sDataFrameName)
 
-        If m_sDataFrame Is Nothing Then
+        If pDataFrame Is Nothing Then
 
             ' Err.Raise throws, so control leaves the handler at this point.
             Err.Raise(vbObjectError + 513, "GeoTextProperties.Expression", "Parent Map Frame no longer exists in Layout.")
@@ -1000,15 +999,15 @@ Public Class GeoTextPropertyPage
 
         End If
 
-        m_pFeatureClass = m_pFeatureLayer.FeatureClass
-        m_pDisplayTable = CType(Me.m_pFeatureLayer, ESRI.ArcGIS.Carto.IDisplayTable)
-        m_pTable = m_pDisplayTable.DisplayTable
+        pFeatureClass = m_pFeatureLayer.FeatureClass
+        pDisplayTable = CType(Me.m_pFeatureLayer, ESRI.ArcGIS.Carto.IDisplayTable)
+        pTable = pDisplayTable.DisplayTable
         ' An empty result leaves the expression as it was. New text fires TextChanged, which saves
         ' it through UpdateProperties.
-        m_sExpression = m_pExpressionBuilder.EditExpression(m_pTable, Me.txtExpression.Text, m_pFieldNames, m_pExpressionConstants)
+        sExpression = m_pExpressionBuilder.EditExpression(pTable, Me.txtExpression.Text, pFieldNames, pExpressionConstants)
 
-        If Not m_sExpression = "" Then
-            Me.txtExpression.Text = m_sExpression
+        If Not sExpression = "" Then
+            Me.txtExpression.Text = sExpression
         End If
 
 
@@ -1106,16 +1105,16 @@ Public Class GeoTextPropertyPage
             Next j
 
             'find the datalayer name
-            Dim p_bFoundFeatureLayer As Boolean = False
+            Dim bFoundFeatureLayer As Boolean = False
             If (Not sPreviousLayerName = "<None>") Then
                 For i = 0 To Me.cmbFeatureLayer.Items.Count - 1
-                    Dim m_sLayer As String = Me.cmbFeatureLayer.Items.Item(i).ToString
-                    If m_sLayer = sPreviousLayerName Then
-                        p_bFoundFeatureLayer = True
-                        Me.cmbFeatureLayer.Text = m_sLayer
+                    Dim sLayer As String = Me.cmbFeatureLayer.Items.Item(i).ToString
+                    If sLayer = sPreviousLayerName Then
+                        bFoundFeatureLayer = True
+                        Me.cmbFeatureLayer.Text = sLayer
                     End If
                 Next i
-                Me.m_bValidLayer = p_bFoundFeatureLayer
+                Me.m_bValidLayer = bFoundFeatureLayer
             Else
                 Me.m_bValidLayer = False
             End If
