@@ -297,22 +297,17 @@ Partial Module General_Functions
                                     ) As IMap
 
         Dim pMap As IMap
-        Dim pTestMap As IMap
         Dim lngMapIndex As Integer
 
         ' The first map whose name matches wins. Names are compared with plain =, unlike the UCase
         ' comparison used for layer names.
         For lngMapIndex = 0 To pDoc.Maps.Count - 1
             If pDoc.Maps.Item(lngMapIndex).Name = sFrameName Then
-                pTestMap = pDoc.Maps.Item(lngMapIndex)
+                pMap = pDoc.Maps.Item(lngMapIndex)
                 Exit For
             End If
         Next
 
-        If Not pTestMap Is Nothing Then
-
-            pMap = pTestMap
-        End If
         ' Nothing when no map has the name.
         Return pMap
     End Function
@@ -579,7 +574,7 @@ Partial Module General_Functions
         Loop
         MakeDataFrameName = ReturnName
     End Function
-    Public Function ParsePath(ByRef strPath As String, ByRef lngPart As String) As String
+    Public Function ParsePath(ByRef strPath As String, ByRef strPart As String) As String
 
         Dim pos As Integer
         Dim hasExt As Boolean
@@ -591,7 +586,7 @@ Partial Module General_Functions
         ' Does the path name contain an extension.
         hasExt = (InStrRev(strPath, ".") > pos)
         ' What parts of path to return.
-        Select Case lngPart
+        Select Case strPart
             Case "FILE_ONLY"
                 If hasExt Then ParsePath = Right$(strPath, Len(strPath) - pos) Else ParsePath = ""
             Case "PATH_ONLY"
